@@ -166,7 +166,7 @@ Partial Class Radiology_IPBillingSearch
         SearchListDiv.Style("Display") = "none"
     End Sub
     Function IsEmail(ByVal email As String) As Boolean
-        Static emailRegex As New Regex("^[_a-z0-9-]+(.[a-z0-9-]+)@[a-z0-9-]+(.[a-z0-9-]+)*(.[a-z]{2,4})$")
+        Static emailRegex As New Regex("^[_a-z0-9-]+(\.[_a-z0-9-]+)*@[a-z0-9-]+(\.[a-z0-9-]+)*(\.[a-z]{2,4})$")
         Return emailRegex.IsMatch(email)
     End Function
     Protected Function SetRowColor(ByVal sRowType As String) As Color
