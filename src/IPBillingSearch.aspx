@@ -5,8 +5,9 @@
     <title>In-patient search</title>
     <script src="node_modules/jquery/dist/jquery.min.js"></script>
     <script>
+        // Each warning is added below the others; a new search clears them.
         function ShowError(title, message) {
-            $('#divMessage').text(title + ': ' + message).show();
+            $('#divMessage').append($('<div>').text(title + ': ' + message)).show();
         }
         // The request entry page belongs to the larger system; the server has encoded the values.
         function SwitchtoRequestEntryPage(patientNo, ipNo, admitDate, doctorCode, bedNo) {
@@ -14,7 +15,7 @@
         }
         // The server takes the grid's page size from the rows that fit the window.
         function SetPageRows() {
-            $('#hidHeight').val(Math.floor(($(window).height() - 330) / 30));
+            $('#hidHeight').val(Math.floor(($(window).height() - 200) / 24));
         }
     </script>
 </head>
