@@ -127,6 +127,8 @@ Partial Class Radiology_IPBillingSearch
 
         Catch ex As Exception
             _result.Dispose()
+            _FunctionsCommon.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            _FunctionsCommon.RunScript(Me, "ShowError('Error','Search failed');")
         End Try
     End Sub
     Private Sub RunScript(ByVal Script As String, Optional ByVal addScriptTag As Boolean = False)

@@ -5,7 +5,7 @@ Imports Cylaza.Sysatro.CAS.Domain
 
 ''' <summary>Jobs 7 and 8 on the page class itself, and the rules of the search that need no data.</summary>
 Public Class PageTests
-    Private Shared ReadOnly DataDirectory As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "src", "App_Data"))
+    Friend Shared ReadOnly DataDirectory As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "src", "App_Data"))
 
     Shared Sub New()
         AppDomain.CurrentDomain.SetData("DataDirectory", DataDirectory)

@@ -1,3 +1,5 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>Jobs 1 to 6 through the site that "site.sh test" has started, with the sample rows of CAS.sql.</summary>
 Public Class SiteTests
     Private ReadOnly _browser As New Browser()
@@ -18,13 +20,23 @@ Public Class SiteTests
     End Sub
 
     <Fact>
-    Public Sub SearchWarnsOfNoCriteriaAnUnreadableDateAndNoResult()
+    Public Sub SearchWarnsOfNoCriteriaAnUnreadableDateNoResultAndAFailure()
         _browser.SignIn()
         Assert.Contains("ShowError('Warning','Give atleast one criteria');", _browser.Post("btnSearch", ""))
         Dim page As String = _browser.Post("btnSearch", "", "txtSearchDOB=31/02/1980")
         Assert.Contains("ShowError('Warning','Invalid Date Format');", page)
         Assert.Contains("Give atleast one criteria", page)
         Assert.Contains("ShowError('Warning','No patient found in given criteria');", _browser.Post("btnSearch", "", "txtSearchDOB=", "txtIpNumber=IP00000"))
+        Dim db As String = Path.Combine(PageTests.DataDirectory, "CAS.db")
+        File.Move(db, db & ".bak")
+        Try
+            page = _browser.Post("btnSearch", "", "txtIpNumber=IP000001")
+        Finally
+            File.Delete(db)
+            File.Move(db & ".bak", db)
+        End Try
+        Assert.Contains("ShowError('Error','Search failed');", page)
+        Assert.Contains("Method : SearchPatient", File.ReadAllText(Path.Combine(PageTests.DataDirectory, "Error.log")))
     End Sub
 
     <Fact>
