@@ -58,7 +58,6 @@ Partial Class Radiology_IPBillingSearch
         End If
     End Sub
     Private Sub SearchPatient()
-        Dim PBll As New PatientBLL
         Dim _Criteria As New Criteria
         Dim _result As New DataTable
         Dim dt As Date
@@ -112,11 +111,10 @@ Partial Class Radiology_IPBillingSearch
             End If
             ' Page size comes from the browser through hidHeight. Empty or values of 1 or less
             ' keep the grid's current PageSize; "12.7" becomes 13.
-            Dim _PageSize As Integer = CInt(Val(hidHeight.Value))
             If Val(hidHeight.Value) > 1 Then
                 grdPatients.PageSize = CInt(Val(hidHeight.Value))
             End If
-            _result = New Cylaza.Sysatro.CAS.Domain.RadiologyBLL().SearchIPPatient(_Criteria)
+            _result = New RadiologyBLL().SearchIPPatient(_Criteria)
             grdPatients.DataSource = _result
             grdPatients.DataBind()
             If _result.Rows.Count = 0 Then
@@ -173,7 +171,7 @@ Partial Class Radiology_IPBillingSearch
     End Function
     Protected Function SetRowColor(ByVal sRowType As String) As Color
         ' "R" rows are light yellow, all others white.
-        Return CType(IIf(sRowType = "R", Color.LightYellow, Color.White), Color)
+        Return If(sRowType = "R", Color.LightYellow, Color.White)
     End Function
     Public Sub BindGridColor()
         Try
