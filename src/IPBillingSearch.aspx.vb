@@ -136,7 +136,7 @@ Partial Class Radiology_IPBillingSearch
         ' Timestamp plus a random number gives each block its own key. Blocks registered with the
         ' same type and key are emitted only once. With addScriptTag the script waits for document
         ' ready.
-        ScriptManager.RegisterClientScriptBlock(Me, Me.[GetType](), DateTime.Now.ToString("yyyyMMddHHmmss") & Rnd(1500), Script, True)
+        ScriptManager.RegisterClientScriptBlock(Me, Me.GetType(), DateTime.Now.ToString("yyyyMMddHHmmss") & Rnd(1500), Script, True)
     End Sub
     Private Sub ShowMessage(ByVal sMessage As String, Optional ByVal bAutoHide As Boolean = True)
         Dim sScript As String
@@ -151,7 +151,7 @@ Partial Class Radiology_IPBillingSearch
                 sScript += "$('#divMessage').delay(6000).fadeOut('slow');"
             End If
         End If
-        ScriptManager.RegisterClientScriptBlock(Me, Me.[GetType](), DateTime.Now.ToString("yyyyMMddHHmmss") & Rnd(500), sScript, True)
+        ScriptManager.RegisterClientScriptBlock(Me, Me.GetType(), DateTime.Now.ToString("yyyyMMddHHmmss") & Rnd(500), sScript, True)
     End Sub
     Protected Sub btnClear_ServerClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnClear.ServerClick
         txtSearchDOB.Value = ""
@@ -179,10 +179,10 @@ Partial Class Radiology_IPBillingSearch
                 ' Column 5 holds the row type. "R" rows get their first four cells highlighted,
                 ' and column 5 is then hidden in every row.
                 If AppHistoryGrid.Rows(i).Cells(5).Text.Trim = "R" Then
-                    AppHistoryGrid.Rows(i).Cells(0).BackColor = Drawing.Color.LightGoldenrodYellow
-                    AppHistoryGrid.Rows(i).Cells(1).BackColor = Drawing.Color.LightGoldenrodYellow
-                    AppHistoryGrid.Rows(i).Cells(2).BackColor = Drawing.Color.LightGoldenrodYellow
-                    AppHistoryGrid.Rows(i).Cells(3).BackColor = Drawing.Color.LightGoldenrodYellow
+                    AppHistoryGrid.Rows(i).Cells(0).BackColor = Color.LightGoldenrodYellow
+                    AppHistoryGrid.Rows(i).Cells(1).BackColor = Color.LightGoldenrodYellow
+                    AppHistoryGrid.Rows(i).Cells(2).BackColor = Color.LightGoldenrodYellow
+                    AppHistoryGrid.Rows(i).Cells(3).BackColor = Color.LightGoldenrodYellow
                 End If
                 AppHistoryGrid.Rows(i).Cells(5).Visible = False
             Next
