@@ -3,7 +3,7 @@ Imports System.Web.UI.WebControls
 Imports Cylaza.Sysatro.CAS.Core
 Imports Cylaza.Sysatro.CAS.Domain
 
-''' <summary>Jobs 7 and 8 on the page class itself, and the rules of the search that need no data.</summary>
+''' <summary>The history grid's colouring and IsEmail on the page class itself, and the rules of the search that need no data.</summary>
 Public Class PageTests
     Friend Shared ReadOnly DataDirectory As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "src", "App_Data"))
 

@@ -1,6 +1,6 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-''' <summary>Jobs 1 to 6 through the site that "site.sh test" has started, with the sample rows of CAS.sql.</summary>
+''' <summary>Opening, search, paging, Select, Cancel and Clear through the site that "site.sh test" has started, with the sample rows of CAS.sql.</summary>
 Public Class SiteTests
     Private ReadOnly _browser As New Browser()
 
